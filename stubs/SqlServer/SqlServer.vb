@@ -107,8 +107,13 @@ Public Class SqlServer
 
     Private Shared Function ReadFull(ByVal oStream As Stream, ByVal aBuffer() As Byte) As Boolean
         Dim nPos As Integer = 0
+        Dim nRead As Integer
         While nPos < aBuffer.Length
-            Dim nRead As Integer = oStream.Read(aBuffer, nPos, aBuffer.Length - nPos)
+            Try
+                nRead = oStream.Read(aBuffer, nPos, aBuffer.Length - nPos)
+            Catch ex As IOException
+                nRead = 0
+            End Try
             If nRead = 0 Then Return False
             nPos += nRead
         End While

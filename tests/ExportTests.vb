@@ -1,0 +1,97 @@
+Imports System.Data.SqlClient
+Imports System.Xml.Linq
+Imports SqlServerStandIn
+Imports Xunit
+
+''' <summary>
+''' Loads and writes as frmDoc.ExportarInventario does, over a SqlConnection to the SQL Server
+''' stand-in. Accounts: 111 with periods 0 and 1 in 2025 and one movement of 2024, 211 with no
+''' movements, 311 with period 13, and 411 of another TipoConta.
+''' </summary>
+Public Class ExportTests
+    Private Const DADOS As String =
+        "INSERT INTO Conta VALUES ('111', 2), ('211', 2), ('311', 2), ('411', 1);" &
+        "INSERT INTO Movimento VALUES (1, '111', '2025-01-01', 0, 1000, 0), (2, '111', '2025-01-15', 1, 100, 40)," &
+        " (3, '111', '2024-12-31', 12, 7, 0), (4, '311', '2025-12-31', 13, 0, 50.5), (5, '411', '2025-03-01', 3, 9, 0);"
+    Private ReadOnly m_Mensagens As New List(Of String)
+
+    ''' <summary>
+    ''' A ClsGeraFileIXDEVO on an open connection to a stand-in over a new database, which holds the
+    ''' schema and the data above when bDados is True and no tables otherwise.
+    ''' </summary>
+    Private Function NovoGerador(ByVal bDados As Boolean) As ClsGeraFileIXDEVO
+        Dim oServer As New SqlServer(0, Path.GetTempFileName())
+        oServer.Start()
+        Dim oConn As New SqlConnection("SERVER=127.0.0.1," & oServer.Port & ";DATABASE=CONTAB;USER=sa;PWD=x")
+        oConn.Open()
+        If bDados Then
+            Using oCmd As New SqlCommand(File.ReadAllText("schema.sql") & DADOS, oConn)
+                oCmd.ExecuteNonQuery()
+            End Using
+        End If
+        Dim oFile As New ClsGeraFileIXDEVO(oConn, "500000000")
+        AddHandler oFile.Informacao, Sub(sMsg) m_Mensagens.Add(sMsg)
+        Return oFile
+    End Function
+
+    <Fact>
+    Public Sub Exportar_EscreveOXmlDasContasEPeriodosEscolhidos()
+        Dim oDados As New subFinReport
+        Dim sFile As String = Path.GetTempFileName()
+        Dim oGerador As ClsGeraFileIXDEVO = NovoGerador(True)
+        Assert.True(oGerador.CarregarDadosContas("11", "899999999999", #1/1/2025#, #12/31/2025#, True, True, False, False, False, oDados), oGerador.Mensagem)
+        Dim oXml As New MyIxdevoFile
+        oXml.Dados = oDados
+        Assert.True(oXml.WriteXML(sFile), oXml.Mensagem)
+
+        Dim oRoot As XElement = XDocument.Load(sFile).Root
+        Assert.Equal("subFinReport", oRoot.Name.LocalName)
+        Assert.Equal("Microsoft Dynamics NAV", oRoot.@product)
+        Assert.Equal("EUR", oRoot.@currencyLCY)
+        Assert.Equal("2025-01-01", oRoot.@startingDate)
+        Assert.Equal("2025-12-31", oRoot.@endingDate)
+        Assert.Equal("1190.5", oRoot.@checkSum)
+        Dim oContas As List(Of XElement) = oRoot.<glAccountTable>.<glAccount>.ToList()
+        Assert.Equal({"111", "211", "311"}, oContas.Select(Function(c) c.@no))
+        Assert.Equal({"2025-01-01|1000|0", "2025-01-15|100|40"},
+                     oContas(0).<glEntry>.Select(Function(e) e.@postingDate & "|" & e.@amountDebit & "|" & e.@amountCredit))
+        Assert.Empty(oContas(1).<glEntry>)
+        Assert.Equal("50.5", oContas(2).<glEntry>.Single().@amountCredit)
+        Assert.Equal(Enumerable.Range(1, 9).Select(Function(i) "Exportar dados referentes às contas: " & i & "*"), m_Mensagens)
+    End Sub
+
+    <Fact>
+    Public Sub CarregarDadosContas_SemAberturaNemMes13_DeixaEssesPeriodosDeFora()
+        Dim oDados As New subFinReport
+        Assert.True(NovoGerador(True).CarregarDadosContas("11", "899999999999", #1/1/2025#, #12/31/2025#, False, False, False, False, False, oDados))
+        Assert.Equal({"111", "211"}, oDados.glAccountTable.Select(Function(c) c.no))
+        Assert.Equal(#1/15/2025#, oDados.glAccountTable(0).glEntry.Single().postingDate)
+        Assert.Equal(140D, oDados.checkSum)
+    End Sub
+
+    <Fact>
+    Public Sub GetDadosContas_LeTodosOsPeriodosDasDatas()
+        Dim oDados As New subFinReport
+        Assert.True(NovoGerador(True).GetDadosContas("11", "899999999999", #1/1/2025#, #12/31/2025#, False, False, False, False, False, oDados))
+        Assert.Equal({"111", "211", "311"}, oDados.glAccountTable.Select(Function(c) c.no))
+        Assert.Equal(2, oDados.glAccountTable(0).glEntry.Length)
+        Assert.Null(oDados.glAccountTable(1).glEntry)
+        Assert.Equal(1190.5D, oDados.checkSum)
+        Assert.Equal({"111 no dia 2025-01-01", "111 no dia 2025-01-15", "211 no dia 1900-01-01", "311 no dia 2025-12-31"}, m_Mensagens)
+    End Sub
+
+    <Fact>
+    Public Sub CarregarDadosContas_SemTabelas_DevolveFalseComAMensagem()
+        Dim oGerador As ClsGeraFileIXDEVO = NovoGerador(False)
+        Assert.False(oGerador.CarregarDadosContas("11", "899999999999", #1/1/2025#, #12/31/2025#, True, True, True, True, True, New subFinReport))
+        Assert.StartsWith("Obter Lista de Valores:", oGerador.Mensagem)
+    End Sub
+
+    <Fact>
+    Public Sub WriteXML_PastaInexistente_DevolveFalseComAMensagem()
+        Dim oXml As New MyIxdevoFile
+        oXml.Dados = New subFinReport
+        Assert.False(oXml.WriteXML(Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString(), "DADOS.xml")))
+        Assert.NotEmpty(oXml.Mensagem)
+    End Sub
+End Class
