@@ -4,11 +4,11 @@ Imports SqlServerStandIn
 Imports Xunit
 
 ''' <summary>
-''' Loads and writes as frmDoc.ExportarInventario does, over a SqlConnection to the SQL Server
-''' stand-in. Accounts: 111 with periods 0 and 1 in 2025 and one movement of 2024, 211 with no
+''' Opens frmDoc, and loads and writes as frmDoc.ExportarInventario does, over a SqlConnection to
+''' the SQL Server stand-in. Accounts: 111 with periods 0 and 1 in 2025 and one movement of 2024, 211 with no
 ''' movements, 311 with period 13, and 411 of another TipoConta.
 ''' </summary>
-Public Class ExportTests
+Public Class ExpIXDEVOTests
     Private Const DADOS As String =
         "INSERT INTO Conta VALUES ('111', 2), ('211', 2), ('311', 2), ('411', 1);" &
         "INSERT INTO Movimento VALUES (1, '111', '2025-01-01', 0, 1000, 0), (2, '111', '2025-01-15', 1, 100, 40)," &
@@ -33,6 +33,27 @@ Public Class ExportTests
         AddHandler oFile.Informacao, Sub(sMsg) m_Mensagens.Add(sMsg)
         Return oFile
     End Function
+
+    <Theory>
+    <InlineData(True, "Aguardar a exportação dos dados...")>
+    <InlineData(False, "Não existe ligação activa para a base de dados...")>
+    Public Sub frmDoc_AoAbrir_MostraOAnoEOEstadoDaLigacao(ByVal bServidor As Boolean, ByVal sEstado As String)
+        Dim oListener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        oListener.Start()
+        Dim nPort As Integer = CType(oListener.LocalEndpoint, Net.IPEndPoint).Port
+        oListener.Stop()
+        If bServidor Then
+            Dim oServer As New SqlServer(nPort, Path.GetTempFileName())
+            oServer.Start()
+        End If
+        Using oForm As New frmDoc("SERVER=127.0.0.1," & nPort & ";DATABASE=CONTAB;USER=sa;PWD=x;Connect Timeout=2", "500000000", "2025")
+            oForm.Show()
+            Assert.StartsWith("Exportar Dados de Consolidação - v", oForm.Text)
+            Assert.Equal(sEstado, oForm.Controls.Find("lblInfo", True)(0).Text.Trim())
+            Assert.Equal(#1/1/2025#, CType(oForm.Controls.Find("EcrDoDia", True)(0), DateTimePicker).Value)
+            Assert.Equal(#12/31/2025#, CType(oForm.Controls.Find("EcrAoDia", True)(0), DateTimePicker).Value)
+        End Using
+    End Sub
 
     <Fact>
     Public Sub Exportar_EscreveOXmlDasContasEPeriodosEscolhidos()
