@@ -235,7 +235,7 @@ Public Class SqlServer
             w.Write(CByte(&HD1))
             For i As Integer = 0 To nCols - 1
                 Dim oValue As Object = aRow(i)
-                If aKind(i) < 3 AndAlso oValue Is DBNull.Value Then
+                If (aKind(i) = 1 OrElse aKind(i) = 2) AndAlso oValue Is DBNull.Value Then
                     w.Write(CByte(0))
                 ElseIf aKind(i) = 1 Then
                     w.Write(CByte(8))
