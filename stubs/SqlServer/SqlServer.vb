@@ -67,9 +67,8 @@ Public Class SqlServer
                         w.Write(New Byte() {0, 0, &HB, 0, 6, 1, 0, &H11, 0, 1, &HFF, &HC, 0, 7, &HD0, 0, 0, 2})
                     Case &H10 'LOGIN7: any login is accepted
                         w.Write(New Byte() {&HE3, 8, 0, 7, 5, 9, 4, &HD0, 0, &H34, 0})
-                        Dim aName() As Byte = Encoding.Unicode.GetBytes(SERVER_NAME)
                         w.Write(CByte(&HAD))
-                        w.Write(CUShort(10 + aName.Length))
+                        w.Write(CUShort(10 + SERVER_NAME.Length * 2))
                         w.Write(New Byte() {1, &H74, 0, 0, 4})
                         WriteBVarChar(w, SERVER_NAME)
                         w.Write(New Byte() {&HC, 0, 7, &HD0})
