@@ -127,7 +127,7 @@ Public Class ClsGeraFileIXDEVO
         Try
             ' If the query fails here, oDados is untouched and the reader stays Nothing.
             oRegDados = oCmd.ExecuteReader()
-        Catch ex As SqlException
+        Catch ex As Exception
             MyOK = False
             m_Messagem = "Obter Lista de Valores:" & ex.Message
         End Try
@@ -302,7 +302,7 @@ Public Class ClsGeraFileIXDEVO
                 oCmd.Parameters.AddWithValue("@DoDia", DoDia.ToString("yyyy-MM-dd"))
                 oCmd.Parameters.AddWithValue("@aoDia", aoDia.ToString("yyyy-MM-dd"))
                 oRegDados = oCmd.ExecuteReader()
-            Catch ex As SqlException
+            Catch ex As Exception
                 MyOK = False
                 m_Messagem = "Obter Lista de Valores:" & ex.Message
             End Try

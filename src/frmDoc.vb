@@ -73,6 +73,10 @@ Public Class frmDoc
         bt_Export.Enabled = bFile
     End Sub
 
+    Private Sub frmDoc_Disposed(sender As Object, e As EventArgs) Handles MyBase.Disposed
+        If AdoCn IsNot Nothing Then AdoCn.Dispose()
+    End Sub
+
     Private Sub bt_Close_Click(sender As Object, e As EventArgs) Handles bt_Close.Click
         Me.Close()
     End Sub
@@ -121,8 +125,8 @@ Public Class frmDoc
 
         End If
         If bResult Then 'Parâmetros iniciais de exportação são válidos...
-            ' A disabled box keeps its Checked state, and that state is passed as it stands.
-            If m_ObjFile.CarregarDadosContas(Me.EcrContaInf.Text, Me.EcrContaSup.Text, EcrDoDia.Value, EcrAoDia.Value, chk00.Checked, chk13.Checked, chk14.Checked, chk15.Checked, chk16.Checked, MyDados) Then
+            ' A disabled box keeps its Checked state, so only a box that is also enabled counts.
+            If m_ObjFile.CarregarDadosContas(Me.EcrContaInf.Text, Me.EcrContaSup.Text, EcrDoDia.Value, EcrAoDia.Value, chk00.Checked And chk00.Enabled, chk13.Checked And chk13.Enabled, chk14.Checked And chk14.Enabled, chk15.Checked And chk15.Enabled, chk16.Checked And chk16.Enabled, MyDados) Then
                 m_FileIXDEVO = New MyIxdevoFile
                 m_FileIXDEVO.Dados = MyDados
                 If m_FileIXDEVO.WriteXML(lblNome.Text) Then
