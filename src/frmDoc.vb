@@ -31,7 +31,7 @@ Public Class frmDoc
         m_Senha = ConnectionBuilder("PWD").ToString
 
     End Sub
-    Private Sub frmEnc_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub frmDoc_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Me.Text = "Exportar Dados de Consolidação - v"
         Dim MyVersao As System.Version
         MyVersao = My.Application.Info.Version
@@ -87,7 +87,7 @@ Public Class frmDoc
     Private Sub PutText(ByVal s)
         InfoTxt.Text = s
     End Sub
-    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles bt_File.Click
+    Private Sub bt_File_Click(sender As Object, e As EventArgs) Handles bt_File.Click
         With oSave
             .Filter = "Ficheiros XML(*.xml)|*.xml"
             .FileName = "DADOS_" & m_ObjFile.EmpNIF & ".xml"
@@ -155,7 +155,7 @@ Public Class frmDoc
         ExportarInventario()
     End Sub
 
-    Private Sub DateTimePicker1_ValueChanged(sender As Object, e As EventArgs) Handles EcrDoDia.ValueChanged
+    Private Sub EcrDoDia_ValueChanged(sender As Object, e As EventArgs) Handles EcrDoDia.ValueChanged
         Dim bActivate As Boolean
         With EcrDoDia.Value
             ' The opening period is offered only when the range starts on 1 January.
@@ -165,7 +165,7 @@ Public Class frmDoc
     End Sub
 
 
-    Private Sub EcrAoDia_CausesValidationChanged(sender As Object, e As EventArgs) Handles EcrAoDia.ValueChanged
+    Private Sub EcrAoDia_ValueChanged(sender As Object, e As EventArgs) Handles EcrAoDia.ValueChanged
         Dim bActivate As Boolean
         With EcrAoDia.Value
             ' Periods 13 to 16 are offered only when the range ends on 31 December.
