@@ -223,7 +223,7 @@ Public Class ClsGeraFileIXDEVO
         Dim oRegDados As SqlDataReader
         Dim sConta As String
 
-        Dim sCnzMovto As String = ""
+        Dim sContaOld As String = ""
         Dim dCredMovto As Decimal
         Dim dDebMovto As Decimal
         Dim dCheckSum As Decimal
@@ -310,7 +310,7 @@ Public Class ClsGeraFileIXDEVO
                 Try
                     ' Reset for each pass. The prefixes split the codes, so one account never
                     ' spans two passes.
-                    sCnzMovto = ""
+                    sContaOld = ""
                     sConta = ""
                     While oRegDados.Read
                         '-- Dados das Contas
@@ -321,7 +321,7 @@ Public Class ClsGeraFileIXDEVO
                         sMesMov = CType(oRegDados.GetValue(oRegDados.GetOrdinal("MMov")), String)
                         DMovto = CVTextoData(CType(oRegDados.GetValue(oRegDados.GetOrdinal("DtMov")), String))
                         '-- Obter dados dos movimentos
-                        If sConta <> sCnzMovto Then
+                        If sConta <> sContaOld Then
                             nRow += 1
                             ReDim Preserve oDados.glAccountTable(nRow)
                             oDados.glAccountTable(nRow) = New subFinReportGlAccount
@@ -343,7 +343,7 @@ Public Class ClsGeraFileIXDEVO
                             End With
                             dCheckSum = dCheckSum + dDebMovto + dCredMovto
                         End If
-                        sCnzMovto = sConta
+                        sContaOld = sConta
                     End While
                     oRegDados.Close()
                 Catch exD As DataException
