@@ -122,7 +122,6 @@ Public Class ClsGeraFileIXDEVO
         dCredMovto = 0
         dDebMovto = 0
         sMesMov = ""
-        dCheckSum = 0
         '-- Apresentar os dados
         Try
             ' If the query fails here, oDados is untouched and the reader stays Nothing.
@@ -241,7 +240,6 @@ Public Class ClsGeraFileIXDEVO
         dCredMovto = 0
         dDebMovto = 0
         sMesMov = ""
-        dCheckSum = 0
         ' The header is written before the first pass, so it is set even if every pass fails.
         With oDados
             .product = "Microsoft Dynamics NAV"
